@@ -260,11 +260,11 @@ Public Property orit_Quantity() As System.Double
     <BrowsableAttribute(False)> _
     <DescriptionAttribute("orit_Created")> _
     <BusinessFieldDisplayInEditorAttribute()> _
-Public Property orit_Created() As System.Date
+Public Property orit_Created() As System.DateTime
         Get
-            Return CType(CurrentRow("orit_Created"), System.Date)
+            Return CType(CurrentRow("orit_Created"), System.DateTime)
         End Get
-        Set(ByVal value As System.Date)
+        Set(ByVal value As System.DateTime)
             Dim e As OrderItemsBOFieldChangingEventArgs = New OrderItemsBOFieldChangingEventArgs(OrderItemsBOFieldNames.orit_Created, value)
             Dim hasChanges As Boolean = False
             With CurrentRow
@@ -690,7 +690,7 @@ Public Property orit_Version() As System.Int32
                     CType(component, OrderItemsBO).orit_Quantity = CType(value, System.Double)
                     Exit Select
                 Case OrderItemsBOFieldNames.orit_Created
-                    CType(component, OrderItemsBO).orit_Created = CType(value, System.Date)
+                    CType(component, OrderItemsBO).orit_Created = CType(value, System.DateTime)
                     Exit Select
                 Case OrderItemsBOFieldNames.orit_Version
                     CType(component, OrderItemsBO).orit_Version = CType(value, System.Int32)
