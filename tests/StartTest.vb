@@ -3,25 +3,38 @@ Imports System.Runtime.InteropServices
 
 Public Class StartTest
 
+    Private Shared Function Start(ByVal database As TestDatabase) As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ChildUpdateParentExample.exe") & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = database.Folder})
+    End Function
+
     ''' <summary>
     ''' Starts the built program as a user does, finds its main window on the X display, closes it,
     ''' and sees the program end with nothing on its console.
     ''' </summary>
     <Fact>
     Public Sub StartShowsMainWindowAndClosingItEndsTheProgram()
+        Using database As New TestDatabase(), program As Process = Start(database)
+            Dim output As Threading.Tasks.Task(Of String) = program.StandardOutput.ReadToEndAsync()
+            Dim errors As Threading.Tasks.Task(Of String) = program.StandardError.ReadToEndAsync()
+            Dim window As IntPtr = X11.WaitForWindow("Example of Child BO updating Parent BO", TimeSpan.FromSeconds(60))
+            If window <> IntPtr.Zero Then X11.Close(window)
+            Dim ended As Boolean = program.WaitForExit(30000)
+            If Not ended Then program.Kill()
+            Assert.NotEqual(IntPtr.Zero, window)
+            Assert.True(ended, "Closing the main window did not end the program.")
+            Assert.Equal("", output.Result & errors.Result)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ErrorOnTheUiThreadIsShownInAMessageBox()
         Using database As New TestDatabase()
-            Dim start As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ChildUpdateParentExample.exe") & """") With {
-                .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = database.Folder}
-            Using program As Process = Process.Start(start)
-                Dim output As Threading.Tasks.Task(Of String) = program.StandardOutput.ReadToEndAsync()
-                Dim errors As Threading.Tasks.Task(Of String) = program.StandardError.ReadToEndAsync()
-                Dim window As IntPtr = X11.WaitForWindow("Example of Child BO updating Parent BO", TimeSpan.FromSeconds(60))
-                If window <> IntPtr.Zero Then X11.Close(window)
-                Dim ended As Boolean = program.WaitForExit(30000)
-                If Not ended Then program.Kill()
-                Assert.NotEqual(IntPtr.Zero, window)
-                Assert.True(ended, "Closing the main window did not end the program.")
-                Assert.Equal("", output.Result & errors.Result)
+            File.Delete(Path.Combine(database.Folder, "ChildUpdateParentExample.db"))
+            Using program As Process = Start(database)
+                Dim box As IntPtr = X11.WaitForWindow("Error", TimeSpan.FromSeconds(60))
+                program.Kill()
+                Assert.NotEqual(IntPtr.Zero, box)
             End Using
         End Using
     End Sub
