@@ -101,7 +101,7 @@ Namespace Business
         ''' </summary>
         Public ReadOnly Property CurrentRow As DataRow
             Get
-                If _RowIndex >= 0 AndAlso _RowIndex < Count Then Return _Table.Rows(_RowIndex)
+                If HasCurrentRow Then Return _Table.Rows(_RowIndex)
                 Return NewDefaultRow()
             End Get
         End Property

@@ -36,13 +36,12 @@ Namespace UI.Windows.Forms
         Inherits ThemedToolStrip
 
         Private _ParentContainer As ContainerControl
-        Private ReadOnly _Navigation, _New, _Edit, _Delete, _Save, _Undo As ToolStripItem()
+        Private ReadOnly _OnWhileIdle, _OnForARecord, _OnWhileChanging As ToolStripItem()
 
         Public Sub New()
-            _Navigation = {AddButton("First", Sub() Primary.MoveFirst()), AddButton("Previous", Sub() Primary.MovePrevious()), AddButton("Next", Sub() Primary.MoveNext()), AddButton("Last", Sub() Primary.MoveLast())}
-            _New = {AddButton("New", Sub() Primary.Add())}
-            _Edit = {AddButton("Edit", Sub() Primary.Edit()), AddButton("Delete", Sub() Primary.DeleteCurrentRow())}
-            _Save = {AddButton("Save", Sub() Form.Save()), AddButton("Undo", Sub() Form.Undo())}
+            _OnWhileIdle = {AddButton("First", Sub() Primary.MoveFirst()), AddButton("Previous", Sub() Primary.MovePrevious()), AddButton("Next", Sub() Primary.MoveNext()), AddButton("Last", Sub() Primary.MoveLast()), AddButton("New", Sub() Primary.Add())}
+            _OnForARecord = {AddButton("Edit", Sub() Primary.Edit()), AddButton("Delete", Sub() Primary.DeleteCurrentRow())}
+            _OnWhileChanging = {AddButton("Save", Sub() Form.Save()), AddButton("Undo", Sub() Form.Undo())}
         End Sub
 
         Public Property UseAlternateThemeColors As Boolean
@@ -77,13 +76,13 @@ Namespace UI.Windows.Forms
         Private Sub UpdateButtons()
             Dim editing As Boolean = Form.IsEditing
             Dim hasRecord As Boolean = Primary IsNot Nothing AndAlso Primary.Count > 0
-            For Each button As ToolStripItem In _Navigation.Concat(_New)
+            For Each button As ToolStripItem In _OnWhileIdle
                 button.Enabled = Not editing
             Next
-            For Each button As ToolStripItem In _Edit
+            For Each button As ToolStripItem In _OnForARecord
                 button.Enabled = Not editing AndAlso hasRecord
             Next
-            For Each button As ToolStripItem In _Save
+            For Each button As ToolStripItem In _OnWhileChanging
                 button.Enabled = editing OrElse Form.IsDirty
             Next
         End Sub
