@@ -20,8 +20,7 @@ Namespace UI.Windows.Forms
         ''' The business objects in the form's fields, parents before their children.
         ''' </summary>
         Friend Function BusinessObjects() As List(Of BusinessLayer)
-            Dim found As List(Of BusinessLayer) = Me.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Select(Function(field) TryCast(field.GetValue(Me), BusinessLayer)).Where(Function(bo) bo IsNot Nothing).Distinct().ToList()
-            Return found.OrderBy(Function(bo) Depth(bo)).ToList()
+            Return Me.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Select(Function(field) TryCast(field.GetValue(Me), BusinessLayer)).Where(Function(bo) bo IsNot Nothing).Distinct().OrderBy(Function(bo) Depth(bo)).ToList()
         End Function
 
         Private Shared Function Depth(ByVal businessObject As BusinessLayer) As Integer
@@ -97,16 +96,20 @@ Namespace UI.Windows.Forms
             For Each control As Control In AllControls(Me)
                 If TypeOf control Is IBusinessBindable Then CType(control, IBusinessBindable).FieldBinding.Write()
             Next
-            For Each bo As BusinessLayer In BusinessObjects()
-                If bo.IsDirty OrElse bo.EditingState <> BusinessEditingState.Idle Then bo.Save()
+            For Each bo As BusinessLayer In BusinessObjects().Where(AddressOf IsChanging)
+                bo.Save()
             Next
         End Sub
 
         Friend Sub Undo()
-            For Each bo As BusinessLayer In BusinessObjects()
-                If bo.IsDirty OrElse bo.EditingState <> BusinessEditingState.Idle Then bo.Undo()
+            For Each bo As BusinessLayer In BusinessObjects().Where(AddressOf IsChanging)
+                bo.Undo()
             Next
         End Sub
+
+        Private Shared Function IsChanging(ByVal businessObject As BusinessLayer) As Boolean
+            Return businessObject.IsDirty OrElse businessObject.EditingState <> BusinessEditingState.Idle
+        End Function
 
     End Class
 
