@@ -23,7 +23,9 @@ Public Class StartTest
             If Not ended Then program.Kill()
             Assert.NotEqual(IntPtr.Zero, window)
             Assert.True(ended, "Closing the main window did not end the program.")
-            Assert.Equal("", output.Result & errors.Result)
+            ' Mono's X11 driver now and then says that it could not set the input method's locale
+            ' modifiers; that line is Mono's, not an error of the program.
+            Assert.Equal("", (output.Result & errors.Result).Replace("Could not set X locale modifiers" & vbLf, ""))
         End Using
     End Sub
 
@@ -42,12 +44,14 @@ Public Class StartTest
 End Class
 
 ''' <summary>
-''' Finds and closes a top-level window of the X display that DISPLAY names.
+''' Finds and closes a top-level window of the X display that DISPLAY names. Its one connection stays
+''' open for the whole run, so that Xvfb, which resets whenever its last client leaves, is not
+''' resetting while a later test opens a form.
 ''' </summary>
 Friend Module X11
     <DllImport("libX11.so.6")> Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
     End Function
-    <DllImport("libX11.so.6")> Private Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    <DllImport("libX11.so.6")> Private Function XFlush(ByVal display As IntPtr) As Integer
     End Function
     <DllImport("libX11.so.6")> Private Function XDefaultRootWindow(ByVal display As IntPtr) As IntPtr
     End Function
@@ -61,6 +65,8 @@ Friend Module X11
     End Function
     <DllImport("libX11.so.6")> Private Function XSendEvent(ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Boolean, ByVal mask As IntPtr, ByRef message As ClientMessage) As Integer
     End Function
+
+    Private ReadOnly Display As IntPtr = XOpenDisplay(IntPtr.Zero)
 
     ''' <summary>XClientMessageEvent as a 64-bit Xlib lays out an XEvent.</summary>
     <StructLayout(LayoutKind.Explicit, Size:=192)>
@@ -76,34 +82,28 @@ Friend Module X11
     ''' Asks the window to close, as a window manager does when its close box is clicked.
     ''' </summary>
     Friend Sub Close(ByVal window As IntPtr)
-        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
-        Dim message As New ClientMessage With {.Type = 33, .Window = window, .MessageType = XInternAtom(display, "WM_PROTOCOLS", False), .Format = 32, .Data0 = XInternAtom(display, "WM_DELETE_WINDOW", False)}
-        XSendEvent(display, window, False, IntPtr.Zero, message)
-        XCloseDisplay(display)
+        Dim message As New ClientMessage With {.Type = 33, .Window = window, .MessageType = XInternAtom(Display, "WM_PROTOCOLS", False), .Format = 32, .Data0 = XInternAtom(Display, "WM_DELETE_WINDOW", False)}
+        XSendEvent(Display, window, False, IntPtr.Zero, message)
+        XFlush(Display)
     End Sub
 
     Friend Function WaitForWindow(ByVal title As String, ByVal timeout As TimeSpan) As IntPtr
-        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
-        Try
-            Dim watch As Stopwatch = Stopwatch.StartNew()
-            While watch.Elapsed < timeout
-                Dim root, parent, children As IntPtr, count As Integer
-                XQueryTree(display, XDefaultRootWindow(display), root, parent, children, count)
-                For i As Integer = 0 To count - 1
-                    Dim window As IntPtr = Marshal.ReadIntPtr(children, i * IntPtr.Size)
-                    Dim name As IntPtr
-                    If XFetchName(display, window, name) <> 0 AndAlso name <> IntPtr.Zero Then
-                        Dim found As Boolean = Marshal.PtrToStringAnsi(name) = title
-                        XFree(name)
-                        If found Then Return window
-                    End If
-                Next
-                If children <> IntPtr.Zero Then XFree(children)
-                Threading.Thread.Sleep(250)
-            End While
-            Return IntPtr.Zero
-        Finally
-            XCloseDisplay(display)
-        End Try
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While watch.Elapsed < timeout
+            Dim root, parent, children As IntPtr, count As Integer
+            XQueryTree(Display, XDefaultRootWindow(Display), root, parent, children, count)
+            For i As Integer = 0 To count - 1
+                Dim window As IntPtr = Marshal.ReadIntPtr(children, i * IntPtr.Size)
+                Dim name As IntPtr
+                If XFetchName(Display, window, name) <> 0 AndAlso name <> IntPtr.Zero Then
+                    Dim found As Boolean = Marshal.PtrToStringAnsi(name) = title
+                    XFree(name)
+                    If found Then Return window
+                End If
+            Next
+            If children <> IntPtr.Zero Then XFree(children)
+            Threading.Thread.Sleep(250)
+        End While
+        Return IntPtr.Zero
     End Function
 End Module
