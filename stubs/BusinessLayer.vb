@@ -189,7 +189,7 @@ Namespace Business
                         child.ReplaceForeignKey(temporaryKey, row(key))
                     Next
                 ElseIf row.RowState = DataRowState.Modified AndAlso IsVersioned Then
-                    row(RowVersionOrTimestampColumn) = CInt(row(RowVersionOrTimestampColumn, DataRowVersion.Original)) + 1
+                    row(RowVersionOrTimestampColumn) = RaisedVersion(row)
                 End If
             Next
             CurrentDataTable.AcceptChanges()
@@ -204,6 +204,13 @@ Namespace Business
         End Property
 
         ''' <summary>
+        ''' The row version that an update writes: the one that was read, plus one.
+        ''' </summary>
+        Private Function RaisedVersion(ByVal row As DataRow) As Integer
+            Return CInt(row(RowVersionOrTimestampColumn, DataRowVersion.Original)) + 1
+        End Function
+
+        ''' <summary>
         ''' Inserts an added row or updates a changed one with the fields of AllFieldsList, values as
         ''' parameters; an update raises the row version by one. Returns the rows written.
         ''' </summary>
@@ -213,7 +220,7 @@ Namespace Business
                 command.Transaction = transaction
                 For Each field As String In fields
                     Dim value As Object = row(field)
-                    If field = RowVersionOrTimestampColumn AndAlso row.RowState = DataRowState.Modified Then value = CInt(row(field, DataRowVersion.Original)) + 1
+                    If field = RowVersionOrTimestampColumn AndAlso row.RowState = DataRowState.Modified Then value = RaisedVersion(row)
                     AddParameter(command, "@" & field, value, field)
                 Next
                 If row.RowState = DataRowState.Added Then
