@@ -83,11 +83,16 @@ Namespace UI.Windows.Forms
         End Sub
 
         ''' <summary>
-        ''' Writes the control's value to the field where the user changed it.
+        ''' Writes the control's value to the field where the user changed it. An error in doing so
+        ''' goes the way of every error on the UI thread, and the control shows the field again.
         ''' </summary>
         Friend Sub Write()
             If _Control.DataBindings.Count = 0 OrElse Equals(ControlValue, _Shown) Then Return
-            _Control.DataBindings(0).WriteValue()
+            Try
+                _Control.DataBindings(0).WriteValue()
+            Catch ex As Exception
+                System.Windows.Forms.Application.OnThreadException(ex)
+            End Try
             Refresh()
         End Sub
 
