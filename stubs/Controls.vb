@@ -30,6 +30,7 @@ Namespace UI.Windows.Forms
         Private _Shown As Object
         Friend Deferred As Boolean
         Friend FormatString As String = String.Empty
+        Friend NullValue As Object
 
         Friend Sub New(ByVal control As Control, ByVal propertyName As String)
             _Control = control
@@ -65,7 +66,12 @@ Namespace UI.Windows.Forms
         Friend Sub Bind()
             _Control.DataBindings.Clear()
             If Deferred OrElse _BusinessObject Is Nothing OrElse String.IsNullOrEmpty(Bindable.BindingField) Then Return
-            _Control.DataBindings.Add(New Binding(_PropertyName, _BusinessObject, Bindable.BindingField, True, DataSourceUpdateMode.Never) With {.FormatString = FormatString})
+            Dim binding As New Binding(_PropertyName, _BusinessObject, Bindable.BindingField, True, DataSourceUpdateMode.Never) With {.FormatString = FormatString}
+            If NullValue IsNot Nothing Then
+                AddHandler binding.Format, Sub(sender, e) If Equals(e.Value, NullValue) Then e.Value = String.Empty
+                AddHandler binding.Parse, Sub(sender, e) If Equals(e.Value, String.Empty) Then e.Value = NullValue
+            End If
+            _Control.DataBindings.Add(binding)
             Refresh()
         End Sub
 
@@ -132,6 +138,7 @@ Namespace UI.Windows.Forms
 
     ''' <summary>
     ''' A text box for a date, shown as a short date. It binds once its initialization has ended.
+    ''' It shows 01/01/1800, the date that stands for none, as an empty box, and writes it for one.
     ''' </summary>
     Public Class DateBox
         Inherits Textbox
@@ -139,6 +146,7 @@ Namespace UI.Windows.Forms
 
         Public Sub New()
             FieldBinding.FormatString = "d"
+            FieldBinding.NullValue = New DateTime(1800, 1, 1)
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -62,6 +62,18 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptiedReceivedDateIsStoredAsNullAndShownEmpty()
+        Window.Click("Edit")
+        MainWindow.Enter(Form.DateBox1, "")
+        Window.Click("Save")
+        Assert.Equal(DBNull.Value, Window.Database.Execute("select ReceivedDate from Orders where or_pk = 1"))
+        Window.Click("Next")
+        Assert.Equal("", Form.DateBox1.Text)
+        Window.Click("Previous")
+        Assert.Equal("", Form.DateBox1.Text)
+    End Sub
+
+    <Fact>
     Public Sub FieldsAreReadOnlyUntilNewOrEdit()
         Assert.True(Form.Textbox2.ReadOnly AndAlso Form.DateBox1.ReadOnly AndAlso Not Form.cboCustomer.Enabled)
         Window.Click("Edit")
