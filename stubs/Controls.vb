@@ -90,17 +90,21 @@ Namespace UI.Windows.Forms
 
         ''' <summary>
         ''' Writes the control's value to the field where the user changed it. An error in doing so
-        ''' goes the way of every error on the UI thread, and the control shows the field again.
+        ''' goes the way of every error on the UI thread, the control shows the field again, and
+        ''' False is returned.
         ''' </summary>
-        Friend Sub Write()
-            If _Control.DataBindings.Count = 0 OrElse Equals(ControlValue, _Shown) Then Return
+        Friend Function Write() As Boolean
+            If _Control.DataBindings.Count = 0 OrElse Equals(ControlValue, _Shown) Then Return True
+            Dim written As Boolean = True
             Try
                 _Control.DataBindings(0).WriteValue()
             Catch ex As Exception
                 System.Windows.Forms.Application.OnThreadException(ex)
+                written = False
             End Try
             Refresh()
-        End Sub
+            Return written
+        End Function
 
     End Class
 

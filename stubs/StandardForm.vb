@@ -90,11 +90,12 @@ Namespace UI.Windows.Forms
         End Sub
 
         ''' <summary>
-        ''' Writes what the user typed, then saves every changed business object, parents first.
+        ''' Writes what the user typed, then saves every changed business object, parents first. A
+        ''' value that can't be written stops the save.
         ''' </summary>
         Friend Sub Save()
             For Each control As Control In AllControls(Me)
-                If TypeOf control Is IBusinessBindable Then CType(control, IBusinessBindable).FieldBinding.Write()
+                If TypeOf control Is IBusinessBindable AndAlso Not CType(control, IBusinessBindable).FieldBinding.Write() Then Return
             Next
             For Each bo As BusinessLayer In BusinessObjects().Where(AddressOf IsChanging)
                 bo.Save()

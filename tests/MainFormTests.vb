@@ -74,6 +74,16 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub SaveWithAValueThatDoesNotParseSavesNothing()
+        Window.Click("Edit")
+        MainWindow.Enter(Form.Textbox2, "PO-1009")
+        Form.DateBox1.Text = "abc"
+        Assert.Single(MainWindow.ErrorsDuring(Sub() Window.Click("Save")))
+        Assert.Equal("PO-1001", Window.Database.Execute("select or_ponumber from Orders where or_pk = 1"))
+        Assert.True(MainWindow.Button(Form.MaintenanceFormToolStrip1, "Save").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub FieldsAreReadOnlyUntilNewOrEdit()
         Assert.True(Form.Textbox2.ReadOnly AndAlso Form.DateBox1.ReadOnly AndAlso Not Form.cboCustomer.Enabled)
         Window.Click("Edit")

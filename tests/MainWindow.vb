@@ -62,6 +62,21 @@ Public NotInheritable Class MainWindow
         form.SelectNextControl(control, True, True, True, True)
     End Sub
 
+    ''' <summary>
+    ''' Does action and returns the errors that reached Application.ThreadException meanwhile.
+    ''' </summary>
+    Public Shared Function ErrorsDuring(ByVal action As Action) As List(Of Exception)
+        Dim errors As New List(Of Exception)
+        Dim handler As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, handler
+        Try
+            action()
+        Finally
+            RemoveHandler Application.ThreadException, handler
+        End Try
+        Return errors
+    End Function
+
     Public Function ItemTexts() As String()
         Return Form.lvwItems.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text & "|" & item.SubItems(1).Text).ToArray()
     End Function

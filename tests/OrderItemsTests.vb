@@ -50,21 +50,15 @@ Public Class OrderItemsTests
 
     <Fact>
     Public Sub AQuantityThatDoesNotParseIsReportedAndTheDialogGoesOn()
-        Dim errors As New List(Of Exception)
-        Dim handler As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
-        AddHandler Application.ThreadException, handler
         Form.lvwItems.Items(0).Selected = True
-        Try
-            Window.InDialog(Form.tsbEditItem, Sub(dialog)
-                                                   MainWindow.Enter(dialog.Textbox2, "x")
-                                                   Assert.Equal("5", dialog.Textbox2.Text)
-                                                   Assert.True(dialog.Visible)
-                                                   MainWindow.Enter(dialog.Textbox2, "8")
-                                                   Assert.Equal("10", Form.Textbox3.Text)
-                                               End Sub)
-        Finally
-            RemoveHandler Application.ThreadException, handler
-        End Try
+        Dim inDialog As Action(Of OrderItemsForm) = Sub(dialog)
+                                                        MainWindow.Enter(dialog.Textbox2, "x")
+                                                        Assert.Equal("5", dialog.Textbox2.Text)
+                                                        Assert.True(dialog.Visible)
+                                                        MainWindow.Enter(dialog.Textbox2, "8")
+                                                        Assert.Equal("10", Form.Textbox3.Text)
+                                                    End Sub
+        Dim errors As List(Of Exception) = MainWindow.ErrorsDuring(Sub() Window.InDialog(Form.tsbEditItem, inDialog))
         Assert.Single(errors)
     End Sub
 
