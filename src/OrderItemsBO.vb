@@ -815,10 +815,11 @@ Public Property orit_Version() As System.Int32
     ''' Raised from the orit_Quantity setter before the new value is written to the row, so
     ''' Me.orit_Quantity still reads the old quantity here. This handler subtracts it, and the
     ''' Changed handler below adds the new one. Example: total 10, item changed from 3 to 5: 10 - 3
-    ''' = 7 here, then 7 + 5 = 12 after the write.
+    ''' = 7 here, then 7 + 5 = 12 after the write. The same quantity raises no Changed event, so
+    ''' nothing is taken out for it here.
     ''' </summary>
     Private Sub OrderItemsBO_orit_QuantityChanging(ByVal sender As System.Object, ByVal e As ChildUpdateParentExample.OrderItemsBO.OrderItemsBOFieldChangingEventArgs) Handles Me.orit_QuantityChanging
-        If ParentBusinessObject Is Nothing Then Return
+        If ParentBusinessObject Is Nothing OrElse Me.orit_Quantity.Equals(e.FieldValue) Then Return
         Dim parentBO = CType(ParentBusinessObject, OrdersBO)
         parentBO.or_TotalQuantity -= Me.orit_Quantity
     End Sub

@@ -27,6 +27,8 @@ Public Class OrderItemsTests
         Form.lvwItems.Items(0).Selected = True
         Window.InDialog(Form.tsbEditItem, Sub(dialog)
                                                Assert.Equal("5", dialog.Textbox2.Text)
+                                               MainWindow.Enter(dialog.Textbox2, "05")
+                                               Assert.Equal("7", Form.Textbox3.Text)
                                                MainWindow.Enter(dialog.Textbox2, "8")
                                                MainWindow.Button(dialog.MaintenanceFormToolStrip1, "Save").PerformClick()
                                            End Sub)
