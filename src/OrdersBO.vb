@@ -485,16 +485,15 @@ Public Class OrdersBO
         _FieldLengths.Add("ReceivedDate", 0)
         _FieldLengths.Add("or_TotalQuantity", 0)
 
-        ' Each field keeps the same order as the other dictionaries. Fields with the same .NET
-        ' type share a code, for example 8 for every Int32 field and 4 for both dates.
+        ' Each field keeps the same order as the other dictionaries.
         _FieldNativeDbTypes = New Dictionary(Of String, Int32)(7)
-        _FieldNativeDbTypes.Add("or_pk", 8)
-        _FieldNativeDbTypes.Add("or_cust_pk", 8)
-        _FieldNativeDbTypes.Add("or_ponumber", 12)
-        _FieldNativeDbTypes.Add("or_Created", 4)
-        _FieldNativeDbTypes.Add("or_Version", 8)
-        _FieldNativeDbTypes.Add("ReceivedDate", 4)
-        _FieldNativeDbTypes.Add("or_TotalQuantity", 6)
+        _FieldNativeDbTypes.Add("or_pk", SqlDbType.Int)
+        _FieldNativeDbTypes.Add("or_cust_pk", SqlDbType.Int)
+        _FieldNativeDbTypes.Add("or_ponumber", SqlDbType.NVarChar)
+        _FieldNativeDbTypes.Add("or_Created", SqlDbType.DateTime)
+        _FieldNativeDbTypes.Add("or_Version", SqlDbType.Int)
+        _FieldNativeDbTypes.Add("ReceivedDate", SqlDbType.DateTime)
+        _FieldNativeDbTypes.Add("or_TotalQuantity", SqlDbType.Float)
 
         ' Left empty, so no field maps to a permission key.
         _FieldPermissionKeys = New Dictionary(Of String, String)(7)
