@@ -607,12 +607,12 @@ Public Property orit_Version() As System.Int32
         _FieldLengths.Add("orit_Version", 0)
 
         _FieldNativeDbTypes = New System.Collections.Generic.Dictionary(Of String, Integer)(6)
-        _FieldNativeDbTypes.Add("orit_pk", CInt(System.Data.SqlDbType.Int))
-        _FieldNativeDbTypes.Add("orit_or_pk", CInt(System.Data.SqlDbType.Int))
-        _FieldNativeDbTypes.Add("orit_prod_pk", CInt(System.Data.SqlDbType.Int))
-        _FieldNativeDbTypes.Add("orit_Quantity", CInt(System.Data.SqlDbType.Float))
-        _FieldNativeDbTypes.Add("orit_Created", CInt(System.Data.SqlDbType.DateTime))
-        _FieldNativeDbTypes.Add("orit_Version", CInt(System.Data.SqlDbType.Int))
+        _FieldNativeDbTypes.Add("orit_pk", System.Data.SqlDbType.Int)
+        _FieldNativeDbTypes.Add("orit_or_pk", System.Data.SqlDbType.Int)
+        _FieldNativeDbTypes.Add("orit_prod_pk", System.Data.SqlDbType.Int)
+        _FieldNativeDbTypes.Add("orit_Quantity", System.Data.SqlDbType.Float)
+        _FieldNativeDbTypes.Add("orit_Created", System.Data.SqlDbType.DateTime)
+        _FieldNativeDbTypes.Add("orit_Version", System.Data.SqlDbType.Int)
 
         ' Left empty, so no field of this object has a permission key.
         _FieldPermissionKeys = New System.Collections.Generic.Dictionary(Of String, String)(6)
