@@ -679,22 +679,16 @@ Public Property orit_Version() As System.Int32
             Select Case Field
                 Case OrderItemsBOFieldNames.orit_pk
                     CType(component, OrderItemsBO).orit_pk = CType(value, System.Int32)
-                    Exit Select
                 Case OrderItemsBOFieldNames.orit_or_pk
                     CType(component, OrderItemsBO).orit_or_pk = CType(value, System.Int32)
-                    Exit Select
                 Case OrderItemsBOFieldNames.orit_prod_pk
                     CType(component, OrderItemsBO).orit_prod_pk = CType(value, System.Int32)
-                    Exit Select
                 Case OrderItemsBOFieldNames.orit_Quantity
                     CType(component, OrderItemsBO).orit_Quantity = CType(value, System.Double)
-                    Exit Select
                 Case OrderItemsBOFieldNames.orit_Created
                     CType(component, OrderItemsBO).orit_Created = CType(value, System.DateTime)
-                    Exit Select
                 Case OrderItemsBOFieldNames.orit_Version
                     CType(component, OrderItemsBO).orit_Version = CType(value, System.Int32)
-                    Exit Select
                 Case Else
                     Throw New BusinessLayerException("Field not supported.")
             End Select
@@ -856,7 +850,7 @@ Public Property orit_Version() As System.Int32
         ''' Stores the field as the base Field, which FieldChanging casts back to the enum.
         ''' </summary>
         Public Sub New(ByVal FieldProperty As OrderItemsBOFieldNames, ByVal Value As Object)
-            MyBase.New([FieldProperty], Value)
+            MyBase.New(FieldProperty, Value)
         End Sub
 
         Public ReadOnly Property FieldChanging() As OrderItemsBOFieldNames
